@@ -44,7 +44,7 @@ Public Class Form1
             lbSefFiles.SelectedIndex = i
             lbSefFiles.Select()
 
-            sDoc = lbSefFiles.Items(i).ToString
+            sDoc = lbSefFiles.GetItemText(lbSefFiles.Items(i))
 
             ' Every schema must be loaded before any interchange is read.
             lvi997.LoadSchema(sPath & "sefs\" & sDoc)
@@ -66,7 +66,7 @@ Public Class Form1
             lbEdiFiles.SelectedIndex = i
             lbEdiFiles.Select()
 
-            sCode = lbEdiFiles.Items(i).ToString()
+            sCode = lbEdiFiles.GetItemText(lbEdiFiles.Items(i))
 
             lvi997.LoadEdi(sPath & "files\" & sCode)
 
@@ -101,6 +101,8 @@ Public Class Form1
         diEdi = New DirectoryInfo(sPath & "files")
 
         ' GetFiles throws if the folder is missing.
+        lbEdiFiles.DisplayMember = "Name"
+        lbSefFiles.DisplayMember = "Name"
         lbEdiFiles.DataSource = diEdi.GetFiles("*.X12")
         lbSefFiles.DataSource = diSef.GetFiles("*.sef")
 

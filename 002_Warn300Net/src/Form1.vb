@@ -29,9 +29,9 @@ Partial Public Class Form1
         ediSef = ediDoc.GetSchemas
         ediSef.EnableStandardReference = False
 
-        ediSef.set_Option(SchemasOptionIDConstants.seoOptionDataSegmentsReferenceAllowPartialMatch, 1)
+        ediSef.Option(SchemasOptionIDConstants.seoOptionDataSegmentsReferenceAllowPartialMatch) = 1
         ' Unknown code values are reported as warnings, so they show up in lbWarnings.
-        ediSef.set_Option(SchemasOptionIDConstants.seoOptionUnknownCodeValueSeverity, SchemasOptionValuesConstants.seoOptionUnknownAsWarning)
+        ediSef.Option(SchemasOptionIDConstants.seoOptionUnknownCodeValueSeverity) = SchemasOptionValuesConstants.seoOptionUnknownAsWarning
 
         Dim nSchemas As Integer = lbSefFiles.Items.Count - 1
 
@@ -42,7 +42,7 @@ Partial Public Class Form1
             lbSefFiles.SelectedIndex = nSefCounter
             lbSefFiles.Select()
 
-            Dim sSefName As String = lbSefFiles.Items(nSefCounter).ToString()
+            Dim sSefName As String = lbSefFiles.GetItemText(lbSefFiles.Items(nSefCounter))
 
             ' This path assumes sPath ends with a separator, as BaseDirectory normally does.
             ediDoc.LoadSchema(sPath & "sefs\" & sSefName, SchemaTypeIDConstants.edicSchemaTypeSef)
@@ -64,7 +64,7 @@ Partial Public Class Form1
             lbEdiFiles.SelectedIndex = nFileCounter
             lbEdiFiles.Select()
 
-            sEdiFile = lbEdiFiles.Items(nFileCounter).ToString()
+            sEdiFile = lbEdiFiles.GetItemText(lbEdiFiles.Items(nFileCounter))
             ediDoc.LoadEdi(sPath & "files\" & sEdiFile)
 
             Dim seg As ediDataSegment
@@ -107,6 +107,8 @@ Partial Public Class Form1
         ' reads sefs.
         Dim diSef As New System.IO.DirectoryInfo(sPath & "files")
 
+        lbEdiFiles.DisplayMember = "Name"
+        lbSefFiles.DisplayMember = "Name"
         lbEdiFiles.DataSource = diSef.GetFiles("*.X12")
         lbSefFiles.DataSource = diEdi.GetFiles("*.sef")
     End Sub
