@@ -86,6 +86,10 @@ Public Class Form1
         Next i
 
         MessageBox.Show("Done")
+
+        Ack.Dispose()
+        sch.Dispose()
+        lvi997.Dispose()
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

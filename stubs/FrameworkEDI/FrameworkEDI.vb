@@ -285,6 +285,10 @@ Public Class ediAcknowledgment
         lines.Add("IEA*1*" & Isa(13))
         File.WriteAllText(path, String.Join("~", lines) & "~")
     End Sub
+
+    Public Sub Dispose()
+        Clear()
+    End Sub
 End Class
 
 Public Class ediWarnings
