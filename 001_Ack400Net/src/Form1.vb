@@ -22,17 +22,17 @@ Public Class Form1
         Dim SefCnt As Integer
 
         Dim seg As Edidev.FrameworkEDI.ediDataSegment
-        Dim sDesc As String
-        Dim sDoc As String
-        Dim sCode As String
+        Dim sAckFile As String
+        Dim sSefFile As String
+        Dim sEdiFile As String
 
-        Dim lvi997 As Edidev.FrameworkEDI.ediDocument
+        Dim ediDoc As Edidev.FrameworkEDI.ediDocument
         Dim sch As Edidev.FrameworkEDI.ediSchemas
         Dim Ack As Edidev.FrameworkEDI.ediAcknowledgment
 
-        lvi997 = New Edidev.FrameworkEDI.ediDocument
-        lvi997.CursorType = Edidev.FrameworkEDI.DocumentCursorTypeConstants.DOCUMENT_CURSOR_TYPE_ON_DEMAND
-        sch = lvi997.GetSchemas
+        ediDoc = New Edidev.FrameworkEDI.ediDocument
+        ediDoc.CursorType = Edidev.FrameworkEDI.DocumentCursorTypeConstants.DOCUMENT_CURSOR_TYPE_ON_DEMAND
+        sch = ediDoc.GetSchemas
         sch.EnableStandardReference = False
         sch.Option(Edidev.FrameworkEDI.SchemasOptionIDConstants.SCHEMAS_OPTION_VALIDATION_LEVEL) = Edidev.FrameworkEDI.SchemasOptionValueConstants.SCHEMAS_OPTION_VALIDATION_LEVEL_RELAXED
         sch.Option(Edidev.FrameworkEDI.SchemasOptionIDConstants.SCHEMAS_OPTION_ALLOW_EDI_SELF_DESCRIBING) = Edidev.FrameworkEDI.SchemasOptionValueConstants.SCHEMAS_OPTION_BOOLEAN_TRUE
@@ -44,15 +44,15 @@ Public Class Form1
             lbSefFiles.SelectedIndex = i
             lbSefFiles.Select()
 
-            sDoc = lbSefFiles.GetItemText(lbSefFiles.Items(i))
+            sSefFile = lbSefFiles.GetItemText(lbSefFiles.Items(i))
 
             ' Every schema must be loaded before any interchange is read.
-            lvi997.LoadSchema(sPath & "sefs\" & sDoc)
+            ediDoc.LoadSchema(sPath & "sefs\" & sSefFile)
             ' Lets the form repaint the selected item while the loop runs.
             System.Windows.Forms.Application.DoEvents()
         Next
 
-        Ack = lvi997.GetAcknowledgment
+        Ack = ediDoc.GetAcknowledgment
         Ack.Option(Edidev.FrameworkEDI.AcknowledgmentOptionIDConstants.ACK_OPTION_CONTROL_NUMBERS_MATCH_ENA) = Edidev.FrameworkEDI.AcknowledgmentOptionConstants.ACK_OPTION_CONTROL_NUMBERS_MATCH_ENABLED_ALL
         Ack.Property(Edidev.FrameworkEDI.AcknowledgmentPropertyIDConstants.ACK_PROPERTY_DEFAULT_RECEIVER_ID) = "1010"
         Ack.Property(Edidev.FrameworkEDI.AcknowledgmentPropertyIDConstants.ACK_PROPERTY_DEFAULT_SENDER_ID) = "10"
@@ -66,11 +66,11 @@ Public Class Form1
             lbEdiFiles.SelectedIndex = i
             lbEdiFiles.Select()
 
-            sCode = lbEdiFiles.GetItemText(lbEdiFiles.Items(i))
+            sEdiFile = lbEdiFiles.GetItemText(lbEdiFiles.Items(i))
 
-            lvi997.LoadEdi(sPath & "files\" & sCode)
+            ediDoc.LoadEdi(sPath & "files\" & sEdiFile)
 
-            seg = lvi997.FirstDataSegment
+            seg = ediDoc.FirstDataSegment
             ' The on-demand cursor reads segments only as they are visited, so walking to the end
             ' processes the whole interchange before its acknowledgment is saved.
             While Not seg Is Nothing
@@ -78,9 +78,9 @@ Public Class Form1
             End While
 
             ' The output name is the input name with a prefix, e.g. "a.X12" gives "997_a.X12".
-            sDesc = "997_" & sCode
+            sAckFile = "997_" & sEdiFile
 
-            Ack.Save(sPath & "AckFiles\" & sDesc)
+            Ack.Save(sPath & "AckFiles\" & sAckFile)
             System.Windows.Forms.Application.DoEvents()
 
         Next i
@@ -89,7 +89,7 @@ Public Class Form1
 
         Ack.Dispose()
         sch.Dispose()
-        lvi997.Dispose()
+        ediDoc.Dispose()
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
