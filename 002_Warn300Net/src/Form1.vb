@@ -102,14 +102,12 @@ Partial Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         sPath = AppDomain.CurrentDomain.BaseDirectory
-        Dim diEdi As New System.IO.DirectoryInfo(sPath & "sefs")
-        ' The names are crossed: diSef reads the files folder and feeds lbEdiFiles, while diEdi
-        ' reads sefs.
-        Dim diSef As New System.IO.DirectoryInfo(sPath & "files")
+        Dim diSef As New System.IO.DirectoryInfo(sPath & "sefs")
+        Dim diEdi As New System.IO.DirectoryInfo(sPath & "files")
 
         lbEdiFiles.DisplayMember = "Name"
         lbSefFiles.DisplayMember = "Name"
-        lbEdiFiles.DataSource = diSef.GetFiles("*.X12")
-        lbSefFiles.DataSource = diEdi.GetFiles("*.sef")
+        lbEdiFiles.DataSource = diEdi.GetFiles("*.X12")
+        lbSefFiles.DataSource = diSef.GetFiles("*.sef")
     End Sub
 End Class
